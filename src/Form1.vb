@@ -108,7 +108,7 @@ Public Class Form1
     End Sub
 
     Private Sub Form1_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
-        Call Exit_sub()
+        Call save_posi_Form1()
     End Sub
 
     Private Sub read_adif_sub()
@@ -139,7 +139,7 @@ Public Class Form1
         Dim sp() As String = {vbCrLf}
         buffer = tmp
         Dim aryBuffer() As String = buffer.Split(sp, System.StringSplitOptions.None)
-        For j = 1 To 20
+        For j = 0 To 20
             If InStr(aryBuffer(j), "<EOH>") > 0 Then
                 Exit For
             End If
@@ -210,8 +210,8 @@ Public Class Form1
                             mode_adi2 = "JT9"
                         ElseIf mode_adi = "JT65" Then
                             mode_adi2 = "JT65"
-                        ElseIf mode_adi = "FT8" Then
-                            mode_adi2 = "FT8"
+                        ElseIf mode_adi = "T10" Then
+                            mode_adi2 = "T10"
                         End If
                         ' Every mode other than SSB, J3E, CW and A1A is tallied in the Digi
                         ' column.
@@ -254,9 +254,9 @@ Public Class Form1
                         Case "20m" : ParenPosition = 15 : fp3 = 19
                         Case "17m" : ParenPosition = 18 : fp3 = 23
                         Case "15m" : ParenPosition = 21 : fp3 = 27
-                        Case "12m" : ParenPosition = 24 : fp3 = 30
-                        Case "10m" : ParenPosition = 27 : fp3 = 34
-                        Case "6m" : ParenPosition = 30 : fp3 = 38
+                        Case "12m" : ParenPosition = 24 : fp3 = 31
+                        Case "10m" : ParenPosition = 27 : fp3 = 35
+                        Case "6m" : ParenPosition = 30 : fp3 = 39
                     End Select
                     Select Case mode_adi
                         Case "CW" : BracketPosition = 0
@@ -329,7 +329,7 @@ Public Class Form1
             For gg = 1 To 31
                 bbuf = bbuf + band_mode_WC_ary(ff, gg) + ","
             Next gg
-            bbuf = bbuf + band_mode_WC_ary(ff, 33)   ' EU など に対応
+            bbuf = bbuf + band_mode_WC_ary(ff, 32)   ' EU など に対応
             PrintLine(fileNo3, bbuf)
         Next ff
         FileClose(fileNo3)
@@ -340,10 +340,10 @@ Public Class Form1
         buf3 = ",21,21,21,21,24,24,24,24,28,28,28,28" : buf4 = ",50,50,50,50"
         header1 = buf0 & buf1 & buf2 & buf3 & buf4
         buf0 = "Entity,Entity Name"
-        buf1 = ",FT8,JT65,JT9,T10,FT8,JT65,JT9,T10,FT8,JT65,JT9,T10"
-        buf2 = ",FT8,JT65,JT9,T10,FT8,JT65,JT9,T10,FT8,JT65,JT9,T10"
-        buf3 = ",FT8,JT65,JT9,T10,FT8,JT65,JT9,T10,FT8,JT65,JT9,T10"
-        buf4 = ",FT8,JT65,JT9,T10"
+        buf1 = ",FT8,JT9,JT65,T10,FT8,JT9,JT65,T10,FT8,JT9,JT65,T10"
+        buf2 = ",FT8,JT9,JT65,T10,FT8,JT9,JT65,T10,FT8,JT9,JT65,T10"
+        buf3 = ",FT8,JT9,JT65,T10,FT8,JT9,JT65,T10,FT8,JT9,JT65,T10"
+        buf4 = ",FT8,JT9,JT65,T10"
         header2 = buf0 & buf1 & buf2 & buf3 & buf4
         fileName4 = Output_fileName2
         FileOpen(fileNo4, fileName4, OpenMode.Output)
@@ -533,6 +533,7 @@ Public Class Form1
         Me.Enabled = False
         Call read_adif_sub()
         DispToolStripMenuItem.Enabled = True
+        Disp2ToolStripMenuItem.Enabled = True
         Me.Enabled = True
 
     End Sub

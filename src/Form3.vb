@@ -39,6 +39,7 @@ Public Class Form3
 
             ListBox1.Visible = False
             Me.Text = " " + Output_fileName1
+            qso_data_ary.Clear()
             Dim ファイル As New StreamReader(Output_fileName_3, Encoding.Default)
             ffp = 0
             Do While ファイル.Peek <> -1
@@ -239,6 +240,7 @@ Public Class Form3
 
             wFile.Close()
 
+            DataGridView1.DataSource = Nothing
             DataGridView1.DataSource = TB
 
             For i = 0 To 31
@@ -263,7 +265,7 @@ Public Class Form3
     End Sub
 
     ''' <summary>
-    ''' The position is saved before hiding, so the next load restores it.
+    ''' The position is saved before closing, so the next load restores it.
     ''' </summary>
     Private Sub BackToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BackToolStripMenuItem.Click
         Form3_Top = Me.Top
@@ -271,7 +273,7 @@ Public Class Form3
         Form3_Height = Me.Height
         Form3_Width = Me.Width
         save_posi_Form3()
-        Me.Hide()
+        Me.Close()
     End Sub
     ''' <summary>
     ''' Closing saves the position the same way as the back item.

@@ -63,7 +63,7 @@ Public Class Form4
             Output_fileName_4 = Replace(Output_fileName2, "_wc_digi.csv", "_wc_digi_QSOs.csv")
 
             ListBox1.Visible = False
-            Me.Text = " " & Output_fileName_2
+            Me.Text = " " & Output_fileName2
 
             ' Encoding.Default is the system ANSI code page; the file must exist or the reader
             ' throws.
@@ -327,6 +327,7 @@ Public Class Form4
             Loop
             sr2.Close()
 
+            DataGridView1.DataSource = Nothing
             DataGridView1.DataSource = TB
 
             ' Widths are set after binding because the grid creates its columns from TB at that
@@ -362,7 +363,7 @@ Public Class Form4
         Form4_Height = Me.Height
         Form4_Width = Me.Width
         Call save_posi_Form4()
-        Me.Hide()
+        Me.Close()
 
     End Sub
 
@@ -386,7 +387,7 @@ Public Class Form4
             Output_fileName_4 = Replace(Output_fileName2, "_wc_digi.csv", "_wc_digi_QSOs.csv")
 
             ListBox1.Visible = False
-            Me.Text = " " & Output_fileName_2
+            Me.Text = " " & Output_fileName2
 
             Dim sr3 As New IO.StreamReader(Output_fileName_4, System.Text.Encoding.Default)
             ffp = 0
