@@ -127,7 +127,13 @@ Public Class Form1
             End Using
         Catch ex As Exception
             MessageBox.Show(ex.Message)
+            Exit Sub
         End Try
+        ' Tally cells start empty for each log, because W is written only into an empty cell.
+        For ff = 0 To 340
+            For gg = 3 To 33 : band_mode_WC_ary(ff, gg) = "" : Next gg
+            For gg = 3 To 43 : band_mode_WC_Digi_ary(ff, gg) = "" : Next gg
+        Next ff
 
         ' The text is flattened and split again so each array element holds exactly one header or
         ' one record, however the export wrapped its lines. Only upper-case <EOH> and <EOR> start
@@ -257,6 +263,7 @@ Public Class Form1
                         Case "12m" : ParenPosition = 24 : fp3 = 31
                         Case "10m" : ParenPosition = 27 : fp3 = 35
                         Case "6m" : ParenPosition = 30 : fp3 = 39
+                        Case Else : Continue For   ' a band with no column, such as 60m or 2m, is not tallied
                     End Select
                     Select Case mode_adi
                         Case "CW" : BracketPosition = 0
@@ -277,14 +284,14 @@ Public Class Form1
                         ' The detail line holds: call, 1 for confirmed or 2 for worked, 30000000
                         ' minus the YYYYMMDD date, the date, band, mode and entity. ListBox4 is
                         ' sorted, so for one call the confirmed lines come before the worked ones.
-                        ' Within each group a later date gives a smaller key and sorts first, as
-                        ' long as the keys have the same number of digits.
-                        ListBox4.Items.Add(call_adi & ",1," & (30000000 - Val(date_adi)).ToString & "," & date_adi & "," & band_adi & "," & mode_adi & "," & get_entity)
+                        ' Within each group a later date gives a smaller key and sorts first; the
+                        ' key is padded to eight digits, so it sorts the same as text.
+                        ListBox4.Items.Add(call_adi & ",1," & (30000000 - Val(date_adi)).ToString("00000000") & "," & date_adi & "," & band_adi & "," & mode_adi & "," & get_entity)
                     Else
                         If band_mode_WC_ary(index1, ParenPosition + BracketPosition) = "" Then
                             band_mode_WC_ary(index1, ParenPosition + BracketPosition) = "W"
                             ListBox3.Items.Add(call_adi & "," & band_adi & "," & mode_adi & "," & entity)
-                            ListBox4.Items.Add(call_adi & ",2," & (30000000 - Val(date_adi)).ToString & "," & date_adi & "," & band_adi & "," & mode_adi & "," & get_entity)
+                            ListBox4.Items.Add(call_adi & ",2," & (30000000 - Val(date_adi)).ToString("00000000") & "," & date_adi & "," & band_adi & "," & mode_adi & "," & get_entity)
                         End If
                     End If
                     fp5 = 0 : If mode_adi2 = "FT8" Then fp5 = 1
@@ -295,12 +302,12 @@ Public Class Form1
                         If QSL_rcvd_adi = "Y" Then
                             band_mode_WC_Digi_ary(index1, fp3 + fp4) = "C"
                             ListBox5.Items.Add(call_adi & "," & band_adi & "," & mode_adi2 & "," & entity)
-                            ListBox6.Items.Add(call_adi & ",1," & (30000000 - Val(date_adi)).ToString & "," & date_adi & "," & band_adi & "," & mode_adi2 & "," & get_entity)
+                            ListBox6.Items.Add(call_adi & ",1," & (30000000 - Val(date_adi)).ToString("00000000") & "," & date_adi & "," & band_adi & "," & mode_adi2 & "," & get_entity)
                         Else
                             If band_mode_WC_Digi_ary(index1, fp3 + fp4) = "" Then
                                 band_mode_WC_Digi_ary(index1, fp3 + fp4) = "W"
                                 ListBox5.Items.Add(call_adi & "," & band_adi & "," & mode_adi2 & "," & entity)
-                                ListBox6.Items.Add(call_adi & ",2," & (30000000 - Val(date_adi)).ToString & "," & date_adi & "," & band_adi & "," & mode_adi2 & "," & get_entity)
+                                ListBox6.Items.Add(call_adi & ",2," & (30000000 - Val(date_adi)).ToString("00000000") & "," & date_adi & "," & band_adi & "," & mode_adi2 & "," & get_entity)
                             End If
                         End If
                     End If
@@ -510,10 +517,10 @@ Public Class Form1
             If .ShowDialog() = DialogResult.OK Then
                 Input_fileName = .FileName
                 SelectedFileName = Path.GetFileName(Input_fileName)
-                buf1 = Replace(SelectedFileName, ".adi", "_wc.csv")
-                buf2 = Replace(SelectedFileName, ".adi", "_wc_digi.csv")
-                buf3 = Replace(SelectedFileName, ".adi", "_wc_QSOs.csv")
-                buf4 = Replace(SelectedFileName, ".adi", "_wc_digi_QSOs.csv")
+                buf1 = Replace(SelectedFileName, ".adi", "_wc.csv", Compare:=CompareMethod.Text)
+                buf2 = Replace(SelectedFileName, ".adi", "_wc_digi.csv", Compare:=CompareMethod.Text)
+                buf3 = Replace(SelectedFileName, ".adi", "_wc_QSOs.csv", Compare:=CompareMethod.Text)
+                buf4 = Replace(SelectedFileName, ".adi", "_wc_digi_QSOs.csv", Compare:=CompareMethod.Text)
                 ' Outputs go to strPath, not to the input's folder, so GetAllFiles at the next
                 ' start finds them and enables the viewer menus.
                 Output_fileName1 = strPath + buf1

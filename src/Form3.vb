@@ -213,7 +213,7 @@ Public Class Form3
             ' 32 values, one per column: Entity, Entity Name, then 10 bands times 3 modes.
             Dim out_data(31) As String
 
-            Dim wFile As New StreamReader(Output_fileName1, Encoding.Default)
+            Using wFile As New StreamReader(Output_fileName1, Encoding.Default)
             ffp = 0
             ' The first two lines of the summary file are headers and are skipped.
             tmp = wFile.ReadLine        ' 行データを変数に格納
@@ -238,7 +238,7 @@ Public Class Form3
 
             Loop
 
-            wFile.Close()
+            End Using
 
             DataGridView1.DataSource = Nothing
             DataGridView1.DataSource = TB
@@ -328,6 +328,10 @@ Public Class Form3
         Dim sp(0) As String
         sp(0) = " "
         Dim out As String() = band_mode.Split(sp, System.StringSplitOptions.None)
+
+        ' The "Entity" header has no space, so it splits into one part and the click ends here.
+        If out.GetUpperBound(0) < 1 Then Exit Sub
+
         band_adi = out(0)
         mode_adi = out(1)
 

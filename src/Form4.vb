@@ -45,6 +45,7 @@ Public Class Form4
         If Trim(Output_fileName2) = "" Then
 
             'オリジナルのファイル名がない場合
+            fpp2 = 0
             Call GetAllFiles2(strPath)
 
             If fpp2 > 0 Then
@@ -94,8 +95,6 @@ Public Class Form4
 
         ' Ensures exactly one backslash between folder and file name.
         If Not dirPath.EndsWith("\") Then dirPath = dirPath & "\"
-
-        fpp2 = 0
 
         For Each buf In files
             'ファイルの一覧を取得し、一覧を表示する
@@ -296,7 +295,7 @@ Public Class Form4
 
             Dim line0(41) As String
 
-            Dim sr2 As New IO.StreamReader(Output_fileName2, System.Text.Encoding.Default)
+            Using sr2 As New IO.StreamReader(Output_fileName2, System.Text.Encoding.Default)
             ffp = 0
 
             ' The first two lines are skipped; data starts on the third line.
@@ -325,7 +324,7 @@ Public Class Form4
                 ffp = ffp + 1
 
             Loop
-            sr2.Close()
+            End Using
 
             DataGridView1.DataSource = Nothing
             DataGridView1.DataSource = TB

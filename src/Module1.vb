@@ -420,7 +420,8 @@ Module Module1
     ''' <summary>
     ''' Resolves nordarex_call and sets get_code, get_entity, entity_name, get_qth and get_code_flag. If
     ''' nothing matches, get_code_flag stays 0 and the other outputs keep the values from the
-    ''' previous call.
+    ''' previous call. If the matched entity is not in the master file, the flag is 0 and they are
+    ''' empty.
     ''' </summary>
     Public Sub get_nordarex_code_sub()
         Dim index As Integer
@@ -447,16 +448,19 @@ Module Module1
 
         If iFind = 0 Then
             Try
-                ' Suffixes are removed before splitting on "/". "/MM" and "/AM" must be removed
-                ' before "/M", or "JA1ABC/MM" would become "JA1ABCM" instead of "JA1ABC".
-                buf = Replace(buf, "/P", "")
-                buf = Replace(buf, "/QRP", "")
-                buf = Replace(buf, "/MM", "")
-                buf = Replace(buf, "/AM", "")
-                buf = Replace(buf, "/M", "")
+                ' Suffixes are removed before splitting on "/". Only a whole part between slashes
+                ' is removed, so "JA1ABC/PY1" keeps its "/PY1"; the "/" added at the end lets the
+                ' last part match, and is taken off again.
+                buf = buf & "/"
+                buf = Replace(buf, "/P/", "/")
+                buf = Replace(buf, "/QRP/", "/")
+                buf = Replace(buf, "/MM/", "/")
+                buf = Replace(buf, "/AM/", "/")
+                buf = Replace(buf, "/M/", "/")
                 For index = 0 To 9
-                    buf = Replace(buf, "/" & index.ToString, "")
+                    buf = Replace(buf, "/" & index.ToString & "/", "/")
                 Next
+                buf = Left(buf, Len(buf) - 1)
 
                 ' For a callsign with a portable prefix, the shorter side is taken as the prefix,
                 ' and a tie goes to the left side: "KH6/JA1ABC" gives "KH6". Only the first two
@@ -591,6 +595,10 @@ end_len_fp_loop:
                         get_entity = ary_entity_mas(index3)
                         entity_name = ary_entity_name_mas(index3)
                         get_qth = ary_entity_name_mas(index3)
+                    Else
+                        ' A prefix matched, but its entity is not in the master file.
+                        get_code_flag = 0
+                        get_code = "" : get_entity = "" : entity_name = "" : get_qth = ""
                     End If
                 End If
             End If

@@ -60,11 +60,11 @@ Public Class JobTests
         Assert.Equal("", f1.Label4.Text & f1.Label6.Text & f1.Label8.Text)
         Assert.False(f1.ConvToolStripMenuItem.Enabled)
 
-        Dim adi = WriteAdi(dir, "my.adi", {"JA1ABC", "20240101", "20m", "CW", "Y"})
+        Dim adi = WriteAdi(dir, "MY.ADI", {"JA1ABC", "20240101", "20m", "CW", "Y"})
         OpenAdi(f1, adi)
         Assert.Equal(adi, f1.Label4.Text)
-        Assert.Equal(strPath & "my_wc.csv", f1.Label6.Text)
-        Assert.Equal(strPath & "my_wc_digi.csv", f1.Label8.Text)
+        Assert.Equal(strPath & "MY_wc.csv", f1.Label6.Text)
+        Assert.Equal(strPath & "MY_wc_digi.csv", f1.Label8.Text)
         Assert.True(f1.ConvToolStripMenuItem.Enabled)
         f1.Close()
     End Sub
@@ -122,7 +122,7 @@ Public Class JobTests
             {"K1AA", "20240101", "6m", "CW", "Y"}, {"K1AA", "20240102", "6m", "SSB", "N"}, {"K1AA", "20240103", "6m", "FT8", "Y"},
             {"K1AA", "20240104", "12m", "FT8", "N"}, {"K1AA", "20240105", "12m", "JT9", "Y"}, {"K1AA", "20240106", "10m", "JT65", "Y"},
             {"K1AA", "20240107", "10m", "FT8", "N"}, {"K1AA", "20240108", "6m", "JT9", "N"}, {"K1AA", "20240109", "6m", "JT65", "Y"},
-            {"K1AA", "20240110", "15m", "T10", "Y"}))
+            {"K1AA", "20240110", "15m", "T10", "Y"}, {"K1AA", "20240111", "2m", "CW", "Y"}))
         f1.ConvToolStripMenuItem.PerformClick()
 
         Dim wc = Path.Combine(dir, "short_wc.csv")
@@ -133,6 +133,14 @@ Public Class JobTests
         Assert.Equal({"C", "W", "C", ""}, {"FT8", "JT9", "JT65", "T10"}.Select(Function(m) Cell(digi, "K", "50", m)))
         Assert.Equal({"", "", "", "C"}, {"FT8", "JT9", "JT65", "T10"}.Select(Function(m) Cell(digi, "K", "21", m)))
         Assert.Contains("K1AA,2024/01/10,15m,T10,C,K", File.ReadAllLines(Path.Combine(dir, "short_wc_digi_QSOs.csv")))
+        ' 2m has no column, so that QSO is left out.
+        Assert.Equal("", Cell(wc, "K", "21", "CW"))
+
+        ' A second log in the same session starts from empty tables.
+        OpenAdi(f1, WriteAdi(dir, "second.adi", {"JA1ABC", "20240101", "40m", "CW", "N"}))
+        f1.ConvToolStripMenuItem.PerformClick()
+        Assert.Equal({"W", ""}, {Cell(Path.Combine(dir, "second_wc.csv"), "JA", "7", "CW"), Cell(Path.Combine(dir, "second_wc.csv"), "K", "50", "CW")})
+        Assert.Equal("", Cell(Path.Combine(dir, "second_wc_digi.csv"), "K", "50", "FT8"))
         f1.Close()
     End Sub
 
@@ -152,6 +160,8 @@ Public Class JobTests
                     WhenShown("MessageBoxForm")
                     ClickCell(f3.DataGridView1, "JA", "14  C", "OnCellContentClick", New DataGridViewCellEventArgs(0, 0))
                     seen.Add(bbuf)
+                    ' A click in the Entity column shows nothing.
+                    ClickCell(f3.DataGridView1, "JA", "Entity", "OnCellContentClick", New DataGridViewCellEventArgs(0, 0))
                     WhenShown("MessageBoxForm")
                     f3.HelpToolStripMenuItem.PerformClick()
                     seen.Add(Split(buf, vbCrLf)(0))

@@ -1,3 +1,5 @@
+Imports System.IO
+
 ''' <summary>The callsign rules that 変換 rests on (Module1.get_nordarex_code_sub), on the sample cty.dat.</summary>
 Public Class RuleTests
 
@@ -34,6 +36,7 @@ Public Class RuleTests
         Assert.Equal("KH6,110,1", Lookup("KH6/JA1ABC"))
         Assert.Equal("KH6,110,1", Lookup("JA1ABC/KH6"))
         Assert.Equal("DL,230,1", Lookup("DL1/KH6"))
+        Assert.Equal("PY,108,1", Lookup("JA1ABC/PY1"))
     End Sub
 
     <Fact>
@@ -42,5 +45,12 @@ Public Class RuleTests
         Assert.Equal("K,291,1", Lookup("KH1XYZ"))
         Assert.Equal("KH6,110,1", Lookup("AH6AB"))
         Assert.Equal(",,0", Lookup("ZS1ABC"))
+        ' An entity that cty.dat has and the master file lacks gives no code, not the last call's.
+        File.AppendAllText(strPath & "cty.dat", "New Zealand: 32: 60: OC: -41.83: -173.27: -12.0: ZL: ZL,ZM;" & vbCrLf)
+        read_cty_dat_sub()
+        Lookup("JA1ABC")
+        nordarex_call = "ZL1ABC"
+        get_nordarex_code_sub()
+        Assert.Equal(",,0", get_entity & "," & get_code & "," & get_code_flag)
     End Sub
 End Class
