@@ -139,7 +139,8 @@ Public Class JobTests
         ' A second log in the same session starts from empty tables.
         OpenAdi(f1, WriteAdi(dir, "second.adi", {"JA1ABC", "20240101", "40m", "CW", "N"}))
         f1.ConvToolStripMenuItem.PerformClick()
-        Assert.Equal({"W", ""}, {Cell(Path.Combine(dir, "second_wc.csv"), "JA", "7", "CW"), Cell(Path.Combine(dir, "second_wc.csv"), "K", "50", "CW")})
+        Dim second = Path.Combine(dir, "second_wc.csv")
+        Assert.Equal({"W", ""}, {Cell(second, "JA", "7", "CW"), Cell(second, "K", "50", "CW")})
         Assert.Equal("", Cell(Path.Combine(dir, "second_wc_digi.csv"), "K", "50", "FT8"))
         f1.Close()
     End Sub
