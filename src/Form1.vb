@@ -14,7 +14,7 @@ Public Class Form1
     Dim band_mode_WC_ary(340, 33) As String
     ''' <summary>
     ''' Same rows as band_mode_WC_ary. From column 3, each band has a group of digital-mode columns
-    ''' addressed by fp3 + fp4.
+    ''' addressed by digi_band_col + digi_mode_col.
     ''' </summary>
     Dim band_mode_WC_Digi_ary(340, 43) As String
 
@@ -248,38 +248,37 @@ Public Class Form1
                 ' and detail list.
                 index1 = ctydat2thwcode_mas_ary_code.IndexOf(get_code)
                 If index1 >= 0 Then
-                    ' The summary column is ParenPosition + BracketPosition. Bands take groups of
-                    ' three starting at column 3, after code, entity and name. For example, 20m
-                    ' SSB is 15 + 1 = 16. fp3 is the first digital column of the band and fp4 is
-                    ' added to it, so 40m JT65 is 11 + 2 = 13.
+                    ' Bands take groups of three summary columns starting at column 3, after code,
+                    ' entity and name. For example, 20m SSB is 15 + 1 = 16. The digital columns
+                    ' come in groups of four the same way, so 40m JT65 is 11 + 2 = 13.
                     Select Case band_adi
-                        Case "160m" : ParenPosition = 3 : fp3 = 3
-                        Case "80m" : ParenPosition = 6 : fp3 = 7
-                        Case "40m" : ParenPosition = 9 : fp3 = 11
-                        Case "30m" : ParenPosition = 12 : fp3 = 15
-                        Case "20m" : ParenPosition = 15 : fp3 = 19
-                        Case "17m" : ParenPosition = 18 : fp3 = 23
-                        Case "15m" : ParenPosition = 21 : fp3 = 27
-                        Case "12m" : ParenPosition = 24 : fp3 = 31
-                        Case "10m" : ParenPosition = 27 : fp3 = 35
-                        Case "6m" : ParenPosition = 30 : fp3 = 39
+                        Case "160m" : band_col = 3 : digi_band_col = 3
+                        Case "80m" : band_col = 6 : digi_band_col = 7
+                        Case "40m" : band_col = 9 : digi_band_col = 11
+                        Case "30m" : band_col = 12 : digi_band_col = 15
+                        Case "20m" : band_col = 15 : digi_band_col = 19
+                        Case "17m" : band_col = 18 : digi_band_col = 23
+                        Case "15m" : band_col = 21 : digi_band_col = 27
+                        Case "12m" : band_col = 24 : digi_band_col = 31
+                        Case "10m" : band_col = 27 : digi_band_col = 35
+                        Case "6m" : band_col = 30 : digi_band_col = 39
                         Case Else : Continue For   ' a band with no column, such as 60m or 2m, is not tallied
                     End Select
                     Select Case mode_adi
-                        Case "CW" : BracketPosition = 0
-                        Case "SSB" : BracketPosition = 1
-                        Case "Digi" : BracketPosition = 2
+                        Case "CW" : mode_col = 0
+                        Case "SSB" : mode_col = 1
+                        Case "Digi" : mode_col = 2
                     End Select
                     Select Case mode_adi2
-                        Case "FT8" : fp4 = 0
-                        Case "JT9" : fp4 = 1
-                        Case "JT65" : fp4 = 2
-                        Case "T10" : fp4 = 3
+                        Case "FT8" : digi_mode_col = 0
+                        Case "JT9" : digi_mode_col = 1
+                        Case "JT65" : digi_mode_col = 2
+                        Case "T10" : digi_mode_col = 3
                     End Select
                     ' A confirmation always writes C. W is written only into an empty cell, so a
                     ' confirmed cell never goes back to W.
                     If QSL_rcvd_adi = "Y" Then
-                        band_mode_WC_ary(index1, ParenPosition + BracketPosition) = "C"
+                        band_mode_WC_ary(index1, band_col + mode_col) = "C"
                         ListBox3.Items.Add(call_adi & "," & band_adi & "," & mode_adi & "," & entity)
                         ' The detail line holds: call, 1 for confirmed or 2 for worked, 30000000
                         ' minus the YYYYMMDD date, the date, band, mode and entity. ListBox4 is
@@ -288,24 +287,24 @@ Public Class Form1
                         ' key is padded to eight digits, so it sorts the same as text.
                         ListBox4.Items.Add(call_adi & ",1," & (30000000 - Val(date_adi)).ToString("00000000") & "," & date_adi & "," & band_adi & "," & mode_adi & "," & get_entity)
                     Else
-                        If band_mode_WC_ary(index1, ParenPosition + BracketPosition) = "" Then
-                            band_mode_WC_ary(index1, ParenPosition + BracketPosition) = "W"
+                        If band_mode_WC_ary(index1, band_col + mode_col) = "" Then
+                            band_mode_WC_ary(index1, band_col + mode_col) = "W"
                             ListBox3.Items.Add(call_adi & "," & band_adi & "," & mode_adi & "," & entity)
                             ListBox4.Items.Add(call_adi & ",2," & (30000000 - Val(date_adi)).ToString("00000000") & "," & date_adi & "," & band_adi & "," & mode_adi & "," & get_entity)
                         End If
                     End If
-                    fp5 = 0 : If mode_adi2 = "FT8" Then fp5 = 1
-                    If mode_adi2 = "JT9" Then fp5 = 1
-                    If mode_adi2 = "JT65" Then fp5 = 1
-                    If mode_adi2 = "T10" Then fp5 = 1
-                    If fp5 = 1 Then
+                    digi_flag = 0 : If mode_adi2 = "FT8" Then digi_flag = 1
+                    If mode_adi2 = "JT9" Then digi_flag = 1
+                    If mode_adi2 = "JT65" Then digi_flag = 1
+                    If mode_adi2 = "T10" Then digi_flag = 1
+                    If digi_flag = 1 Then
                         If QSL_rcvd_adi = "Y" Then
-                            band_mode_WC_Digi_ary(index1, fp3 + fp4) = "C"
+                            band_mode_WC_Digi_ary(index1, digi_band_col + digi_mode_col) = "C"
                             ListBox5.Items.Add(call_adi & "," & band_adi & "," & mode_adi2 & "," & entity)
                             ListBox6.Items.Add(call_adi & ",1," & (30000000 - Val(date_adi)).ToString("00000000") & "," & date_adi & "," & band_adi & "," & mode_adi2 & "," & get_entity)
                         Else
-                            If band_mode_WC_Digi_ary(index1, fp3 + fp4) = "" Then
-                                band_mode_WC_Digi_ary(index1, fp3 + fp4) = "W"
+                            If band_mode_WC_Digi_ary(index1, digi_band_col + digi_mode_col) = "" Then
+                                band_mode_WC_Digi_ary(index1, digi_band_col + digi_mode_col) = "W"
                                 ListBox5.Items.Add(call_adi & "," & band_adi & "," & mode_adi2 & "," & entity)
                                 ListBox6.Items.Add(call_adi & ",2," & (30000000 - Val(date_adi)).ToString("00000000") & "," & date_adi & "," & band_adi & "," & mode_adi2 & "," & get_entity)
                             End If

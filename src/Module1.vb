@@ -120,9 +120,11 @@ Module Module1
     Public EntryCounter As Integer
     Public ParenPosition As Integer
     Public BracketPosition As Integer
-    Public fp3 As Integer
-    Public fp4 As Integer
-    Public fp5 As Integer
+    Public band_col As Integer
+    Public mode_col As Integer
+    Public digi_band_col As Integer
+    Public digi_mode_col As Integer
+    Public digi_flag As Integer
     Public ffp5 As Integer
 
     Public fpp As Integer
@@ -367,8 +369,6 @@ Module Module1
             fileName11 = strPath & "ctydat2thwcode.mas"
             sr5 = New StreamReader(fileName11, System.Text.Encoding.Default)
 
-
-            BracketPosition = 0
             Do While sr5.Peek() <> -1
                 tmp = sr5.ReadLine()
                 ' The master file is comma-separated, and fields 0, 1 and 3 are used, so each line
