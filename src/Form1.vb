@@ -113,9 +113,7 @@ Public Class Form1
 
     Private Sub read_adif_sub()
         '  Adif File から dxcc 毎の WkdCfm を抽出
-        Dim startTime As DateTime = DateTime.Now
         Dim gtBuf() As String
-        Dim buffer As String
         input_adif_path = Input_fileName
         TextBox1.Clear()
         ListBox3.Items.Clear() : ListBox4.Items.Clear()
@@ -143,8 +141,7 @@ Public Class Form1
         tmp = Replace(tmp, "<EOH>", "<EOH>" & vbCrLf)
         tmp = Replace(tmp, "<EOR>", "<EOR>" & vbCrLf)
         Dim sp() As String = {vbCrLf}
-        buffer = tmp
-        Dim aryBuffer() As String = buffer.Split(sp, System.StringSplitOptions.None)
+        Dim aryBuffer() As String = tmp.Split(sp, System.StringSplitOptions.None)
         For j = 0 To 20
             If InStr(aryBuffer(j), "<EOH>") > 0 Then
                 Exit For
@@ -154,7 +151,6 @@ Public Class Form1
         ' break, so records run from 1 to UBound - 1. A header plus three records splits into five
         ' elements, so UBound is 4 and fpp is 3.
         fpp = aryBuffer.GetUpperBound(0) - 1
-        ffpp = 0
         ProgressBar1.Minimum = 1
         ProgressBar1.Maximum = fpp
         Label2.Text = " 1 / 7"
@@ -165,18 +161,14 @@ Public Class Form1
             ProgressBar1.Value = i
             If InStr(aryBuffer(i), "<CALL:") > 0 Then
                 Dim bsp() As String = {"<"}
-                buffer = aryBuffer(i)
-                Dim bBuffer() As String = buffer.Split(bsp, System.StringSplitOptions.None)
-                ' EntryCounter is the number of '<' in the record minus one, so k + 1 below stays
-                ' within the pieces of the split on '>'.
-                EntryCounter = bBuffer.GetUpperBound(0) - 1
+                Dim bBuffer() As String = aryBuffer(i).Split(bsp, System.StringSplitOptions.None)
                 QSL_rcvd_adi = "" : mode_adi = "" : mode_adi2 = ""
                 entity = "" : get_code = ""
-                For k = 0 To EntryCounter
-                    buf = aryBuffer(i)
+                ' k runs to the number of '<' in the record minus one, so k + 1 below stays within
+                ' the pieces of the split on '>'.
+                For k = 0 To bBuffer.GetUpperBound(0) - 1
                     Dim sp1() As String = {">"}
-                    Dim buffer1 As String = buf
-                    gtBuf = buffer1.Split(sp1, System.StringSplitOptions.None)
+                    gtBuf = aryBuffer(i).Split(sp1, System.StringSplitOptions.None)
                     buf1 = gtBuf(k)
                     buf2 = gtBuf(k + 1)
                     ' Each piece before a '>' ends with a tag name, and the piece after it starts
@@ -185,28 +177,23 @@ Public Class Form1
                     ' "<BAND:3" is "20m<MODE:2", so band_adi becomes "20m".
                     If InStr("<" & buf1, "<CALL:") > 0 Then
                         Dim sp6() As String = {"<"}
-                        Dim buffer6 As String = buf2
-                        Dim bbuf6() As String = buffer6.Split(sp6, System.StringSplitOptions.None)
+                        Dim bbuf6() As String = buf2.Split(sp6, System.StringSplitOptions.None)
                         call_adi = bbuf6(0)
                     ElseIf InStr("<" & buf1, "<QSO_DATE:") > 0 Then
                         Dim sp2() As String = {"<"}
-                        Dim buffer2 As String = buf2
-                        Dim bbuf2() As String = buffer2.Split(sp2, System.StringSplitOptions.None)
+                        Dim bbuf2() As String = buf2.Split(sp2, System.StringSplitOptions.None)
                         date_adi = bbuf2(0)
                     ElseIf InStr("<" & buf1, "<FREQ:") > 0 Then
                         Dim sp5() As String = {"<"}
-                        Dim buffer5 As String = buf2
-                        Dim bbuf5() As String = buffer5.Split(sp5, System.StringSplitOptions.None)
+                        Dim bbuf5() As String = buf2.Split(sp5, System.StringSplitOptions.None)
                         freq_adi = bbuf5(0)
                     ElseIf InStr("<" & buf1, "<BAND:") > 0 Then
                         Dim sp7() As String = {"<"}
-                        Dim buffer7 As String = buf2
-                        Dim bbuf7() As String = buffer7.Split(sp7, System.StringSplitOptions.None)
+                        Dim bbuf7() As String = buf2.Split(sp7, System.StringSplitOptions.None)
                         band_adi = bbuf7(0)
                     ElseIf InStr("<" & buf1, "<MODE:") > 0 Then
                         Dim sp3() As String = {"<"}
-                        Dim buffer3 As String = buf2
-                        Dim bbuf3() As String = buffer3.Split(sp3, System.StringSplitOptions.None)
+                        Dim bbuf3() As String = buf2.Split(sp3, System.StringSplitOptions.None)
                         mode_adi = bbuf3(0)
                         ' This must run before the mapping below, which overwrites mode_adi with
                         ' CW, SSB or Digi.
@@ -234,8 +221,7 @@ Public Class Form1
                         End If
                     ElseIf InStr("<" & buf1, "<QSL_RCVD:") > 0 Then
                         Dim sp4() As String = {"<"}
-                        Dim buffer4 As String = buf2
-                        Dim bbuf4() As String = buffer4.Split(sp4, System.StringSplitOptions.None)
+                        Dim bbuf4() As String = buf2.Split(sp4, System.StringSplitOptions.None)
                         QSL_rcvd_adi = bbuf4(0)
                     End If
                 Next k
@@ -376,7 +362,6 @@ Public Class Form1
         Dim buf1st(ListBox3.Items.Count) As String
         ProgressBar1.Minimum = 1
         ProgressBar1.Maximum = ListBox3.Items.Count + 2
-        ffpp1 = ListBox3.Items.Count + 2
         For jj = 0 To ListBox3.Items.Count - 1
             buf1st(jj) = ListBox3.Items.Item(jj).ToString
             ProgressBar1.Value = jj + 1
@@ -420,7 +405,6 @@ Public Class Form1
         Dim buf2nd(ListBox5.Items.Count) As String
         ProgressBar1.Minimum = 1
         ProgressBar1.Maximum = ListBox5.Items.Count + 2
-        ffpp1 = ListBox3.Items.Count + 2
         For jj = 0 To ListBox5.Items.Count - 1
             buf2nd(jj) = ListBox5.Items.Item(jj).ToString
             ProgressBar1.Value = jj + 1
@@ -453,8 +437,6 @@ Public Class Form1
         End Using
         ProgressBar1.Value = 1
 
-        Dim endingTime As DateTime = DateTime.Now
-        Dim span As TimeSpan = endingTime - startTime
         Label2.Text = "終了"
         Label2.ForeColor = Color.Blue
 
@@ -472,8 +454,7 @@ Public Class Form1
         While reader.Peek <> -1
             tmp = reader.ReadLine
             Dim sp() As String = {","}
-            Dim buffer As String = tmp
-            Dim bbuf() As String = buffer.Split(sp, System.StringSplitOptions.None)
+            Dim bbuf() As String = tmp.Split(sp, System.StringSplitOptions.None)
 
             ctydat2thwcode_mas_ary_code.Add(bbuf(1))
             ctydat2thwcode_mas_ary_entity.Add(Trim(bbuf(0)))
@@ -626,9 +607,7 @@ Public Class Form1
            , "変換処理が終了したらメニューの [ 表示１ ] か [ 表示２ ] をクリックして下さい。" _
            }
         buf = ""
-        ' 23 is the last index of the 24-entry array, so adding a help line needs this bound
-        ' raised.
-        For i = 0 To 23
+        For i = 0 To strArray.GetUpperBound(0)
             buf = buf + strArray(i) + vbCrLf
         Next i
         MessageBox.Show(buf)

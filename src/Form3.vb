@@ -30,9 +30,6 @@ Public Class Form3
                 ListBox1.Visible = True
             End If
         Else
-            Me.Text = " " + Output_fileName1
-            ListBox1.Visible = False
-
             ' The contact list for a summary "X_wc.csv" is read from "X_wc_QSOs.csv"; the reader
             ' throws if that file does not exist.
             Output_fileName_3 = Replace(Output_fileName1, "_wc.csv", "_wc_QSOs.csv")
@@ -41,7 +38,6 @@ Public Class Form3
             Me.Text = " " + Output_fileName1
             qso_data_ary.Clear()
             Dim ファイル As New StreamReader(Output_fileName_3, Encoding.Default)
-            ffp = 0
             Do While ファイル.Peek <> -1
                 tmp = ファイル.ReadLine  ' 行データを変数に格納
                 qso_data_ary.Add(tmp)
@@ -214,7 +210,6 @@ Public Class Form3
             Dim out_data(31) As String
 
             Using wFile As New StreamReader(Output_fileName1, Encoding.Default)
-            ffp = 0
             ' The first two lines of the summary file are headers and are skipped.
             tmp = wFile.ReadLine        ' 行データを変数に格納
             tmp = wFile.ReadLine        ' 行データを変数に格納
@@ -224,7 +219,6 @@ Public Class Form3
                 Dim sp(0) As String
                 sp(0) = ","
                 Dim out As String() = tmp.Split(sp, System.StringSplitOptions.None)
-                EntryCounter = out.GetUpperBound(0)
 
                 ' Each data row needs at least 32 comma-separated fields or out(i) throws; extra
                 ' fields are ignored. The leading space pads the cell text.
@@ -233,8 +227,6 @@ Public Class Form3
                 Next
 
                 TB.Rows.Add(out_data)
-
-                ffp = ffp + 1
 
             Loop
 
@@ -300,7 +292,6 @@ Public Class Form3
             ListBox1.Visible = False
             Me.Text = " " + Output_fileName1
             Dim ファイル As New StreamReader(Output_fileName_3, Encoding.Default)
-            ffp = 0
             Do While ファイル.Peek <> -1
                 tmp = ファイル.ReadLine  ' 行データを変数に格納
                 qso_data_ary.Add(tmp)

@@ -54,10 +54,6 @@ Public Class Form4
 
         Else
 
-            Me.Text = " " & Output_fileName2
-
-            ListBox1.Visible = False
-
             qso_data_ary2.Clear()
             ' The QSO detail file sits next to the summary file, e.g. "abc_wc_digi.csv" gives
             ' "abc_wc_digi_QSOs.csv".
@@ -69,7 +65,6 @@ Public Class Form4
             ' Encoding.Default is the system ANSI code page; the file must exist or the reader
             ' throws.
             Dim sr As New IO.StreamReader(Output_fileName_4, System.Text.Encoding.Default)
-            ffp = 0
             Do While sr.Peek() <> -1
 
                 tmp = sr.ReadLine()
@@ -296,7 +291,6 @@ Public Class Form4
             Dim line0(41) As String
 
             Using sr2 As New IO.StreamReader(Output_fileName2, System.Text.Encoding.Default)
-            ffp = 0
 
             ' The first two lines are skipped; data starts on the third line.
             tmp = sr2.ReadLine()
@@ -306,12 +300,8 @@ Public Class Form4
 
                 tmp = sr2.ReadLine()
 
-                Dim fname As String() = New String(0) {","}
-                Dim tmps As String = tmp
-                Dim r As String() = tmps.Split(fname, System.StringSplitOptions.None)
-
-                ' Holds the index of the last field, so 42 fields give 41.
-                EntryCounter = r.GetUpperBound(0)
+                Dim sp As String() = New String(0) {","}
+                Dim r As String() = tmp.Split(sp, System.StringSplitOptions.None)
 
                 ' Each data line must have at least 42 comma-separated fields; extra fields are
                 ' ignored. Every value gets a leading space before display.
@@ -320,8 +310,6 @@ Public Class Form4
                 Next ip
 
                 TB.Rows.Add(line0)
-
-                ffp = ffp + 1
 
             Loop
             End Using
@@ -389,7 +377,6 @@ Public Class Form4
             Me.Text = " " & Output_fileName2
 
             Dim sr3 As New IO.StreamReader(Output_fileName_4, System.Text.Encoding.Default)
-            ffp = 0
             Do While sr3.Peek() <> -1
                 tmp = sr3.ReadLine()
 
@@ -405,7 +392,7 @@ Public Class Form4
 
     Private Sub DataGridView1_MouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles DataGridView1.MouseClick
 
-        Dim fname As String()
+        Dim sp As String()
 
         Dim down_loop As Integer
 
@@ -427,9 +414,8 @@ Public Class Form4
         band_mode = Replace(band_mode, "  ", " ")
         band_mode = Replace(band_mode, "  ", " ")
 
-        fname = New String(0) {" "}
-        Dim tmps4 As String = band_mode
-        Dim r4() As String = tmps4.Split(fname, System.StringSplitOptions.None)
+        sp = New String(0) {" "}
+        Dim r4() As String = band_mode.Split(sp, System.StringSplitOptions.None)
 
         ' The "Entity" header has no space, so it splits into one part and the click ends here.
         If r4.GetUpperBound(0) < 1 Then Exit Sub
@@ -469,9 +455,8 @@ Public Class Form4
 
             buf = qso_data_ary2.Item(down_loop)
 
-            fname = New String(0) {","}
-            Dim tmps As String = buf
-            Dim r() As String = tmps.Split(fname, System.StringSplitOptions.None)
+            sp = New String(0) {","}
+            Dim r() As String = buf.Split(sp, System.StringSplitOptions.None)
 
             buf0 = r(0)
             buf1 = r(1)

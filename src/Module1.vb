@@ -125,16 +125,12 @@ Module Module1
     Public digi_band_col As Integer
     Public digi_mode_col As Integer
     Public digi_flag As Integer
-    Public ffp5 As Integer
 
     Public fpp As Integer
-    Public ffp As Integer
 
     Public fpp2 As Integer
     Public ffp2 As Integer
 
-    Public ffpp As Integer
-    Public ffpp1 As Integer
     Public ffpp2 As Integer
     Public ffpp3 As Integer
     Public ffpp4 As Integer
@@ -264,7 +260,6 @@ Module Module1
             FileOpen(fileNo14, fileName14, OpenMode.Output)
             ' EntryCounter is the 0-based record number written to the work files.
             EntryCounter = 0
-            ffp5 = 0
 
             Do While sr4.Peek() <> -1
                 tmp = sr4.ReadLine()
@@ -273,7 +268,6 @@ Module Module1
                 ' the comma-separated prefix list. A record with fewer than 9 fields throws and
                 ' ends in the catch below.
                 entity_name = flist4(0)
-                entity = flist4(7)
                 entity = Trim(flist4(7))
                 PrintLine(fileNo12, entity & "," & entity_name & "," & EntryCounter.ToString)
                 For Each tmps0 In flist4(8).Split(",")
@@ -487,50 +481,48 @@ Module Module1
 
 
             Try
-                EntryCounter = Len(buf)
                 ' Longest-prefix match. For "JA1ABC" the lookups are "JA1ABC" in the Len6 table,
                 ' then "JA1AB" in Len5, and so on down to "J" in Len1. The first hit leaves the
                 ' loop. Lengths above 6 have no Case and are skipped.
-                For prefixLen As Integer = EntryCounter To 1 Step -1
-                    ParenPosition = prefixLen
-                    search_callsign = Left(buf, ParenPosition)
-                    Select Case ParenPosition - 1
-                        Case 5
+                For prefixLen As Integer = Len(buf) To 1 Step -1
+                    search_callsign = Left(buf, prefixLen)
+                    Select Case prefixLen
+                        Case 6
                             index1 = ary_prefix_Len6.IndexOf(search_callsign)
                             If Not index1 = -1 Then
                                 entity = ary_entity_Len6(index1)
                                 GoTo end_len_fp_loop
                             End If
 
-                        Case 4
+                        Case 5
                             index1 = ary_prefix_Len5.IndexOf(search_callsign)
                             If Not index1 = -1 Then
                                 entity = ary_entity_Len5(index1)
                                 GoTo end_len_fp_loop
                             End If
 
-                        Case 3
+                        Case 4
                             index1 = ary_prefix_Len4.IndexOf(search_callsign)
                             If Not index1 = -1 Then
                                 entity = ary_entity_Len4(index1)
                                 GoTo end_len_fp_loop
                             End If
 
-                        Case 2
+                        Case 3
                             index1 = ary_prefix_Len3.IndexOf(search_callsign)
                             If Not index1 = -1 Then
                                 entity = ary_entity_Len3(index1)
                                 GoTo end_len_fp_loop
                             End If
 
-                        Case 1
+                        Case 2
                             index1 = ary_prefix_Len2.IndexOf(search_callsign)
                             If Not index1 = -1 Then
                                 entity = ary_entity_Len2(index1)
                                 GoTo end_len_fp_loop
                             End If
 
-                        Case 0
+                        Case 1
                             index1 = ary_prefix_Len1.IndexOf(search_callsign)
                             If Not index1 = -1 Then
                                 entity = ary_entity_Len1(index1)
