@@ -394,7 +394,7 @@ Public Class Form4
 
         Dim sp As String()
 
-        Dim down_loop As Integer
+        Dim qq As Integer
 
         ' A click that lands outside any cell leaves no current cell to read.
         If DataGridView1.CurrentCell Is Nothing Then Exit Sub
@@ -451,9 +451,9 @@ Public Class Form4
         bbuf = ""
 
         ' Each QSO line must have at least six comma-separated fields, or indexing r(5) throws.
-        For down_loop = 0 To qso_data_ary2.Count - 1
+        For qq = 0 To qso_data_ary2.Count - 1
 
-            buf = qso_data_ary2.Item(down_loop)
+            buf = qso_data_ary2.Item(qq)
 
             sp = New String(0) {","}
             Dim r() As String = buf.Split(sp, System.StringSplitOptions.None)
@@ -477,7 +477,7 @@ Public Class Form4
                 bbuf = bbuf & buf0 & "_" & buf1 & "_" & buf4 & vbCrLf
             End If
 
-        Next down_loop
+        Next qq
 
         ttmp = entity_ & " " & freq_adi & " " & mode_adi
         ' An empty result still shows the box, titled with entity, band name and mode.
@@ -512,28 +512,28 @@ Public Class Form4
 
     Private Sub HelpToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles HelpToolStripMenuItem.Click
 
-        Dim buf000(30) As String
-        buf000(0) = "***  操作方法   ***"
-        buf000(1) = ""
-        buf000(2) = "[ 変換 ] 処理を終了直後では直ぐに ＊_wc_digi.csv の内容が表示されます。"
-        buf000(3) = ""
-        buf000(4) = "[ 変換 ] 処理をしていない時には"
-        buf000(5) = "変換処理済の ＊_wc_digi.csv を探してあればリストに表示されます。"
-        buf000(6) = "複数のファイルがある時にはマウスでクリックして選択して下さい。"
-        buf000(7) = ""
-        buf000(8) = "表示されている W は WKD ,  C は CFM を意味します。"
-        buf000(9) = ""
-        buf000(10) = "W , C のあるセルをクリックとＱＳＯデータの内訳が表示されます。"
-        buf000(11) = ""
-        buf000(12) = "表示されたウインドウの [ OK ] をクリックしないと次には進めません。"
-        buf000(13) = ""
+        Dim help(30) As String
+        help(0) = "***  操作方法   ***"
+        help(1) = ""
+        help(2) = "[ 変換 ] 処理を終了直後では直ぐに ＊_wc_digi.csv の内容が表示されます。"
+        help(3) = ""
+        help(4) = "[ 変換 ] 処理をしていない時には"
+        help(5) = "変換処理済の ＊_wc_digi.csv を探してあればリストに表示されます。"
+        help(6) = "複数のファイルがある時にはマウスでクリックして選択して下さい。"
+        help(7) = ""
+        help(8) = "表示されている W は WKD ,  C は CFM を意味します。"
+        help(9) = ""
+        help(10) = "W , C のあるセルをクリックとＱＳＯデータの内訳が表示されます。"
+        help(11) = ""
+        help(12) = "表示されたウインドウの [ OK ] をクリックしないと次には進めません。"
+        help(13) = ""
 
         buf = ""
         ' Only entries 0 to 13 are joined, so any new help line needs this bound raised.
-        For down_loop As Integer = 0 To 13
+        For i As Integer = 0 To 13
 
-            buf = buf & buf000(down_loop) & vbCrLf
-        Next down_loop
+            buf = buf & help(i) & vbCrLf
+        Next i
 
         MessageBox.Show(buf)
 
